@@ -13,7 +13,7 @@ Imports Microsoft.VisualBasic
 
 
 Module Module1
-    Public FicXML As String = Application.StartupPath & "\configuration.xml"
+    Public FicXML As String = Application.StartupPath & IO.Path.DirectorySeparatorChar & "configuration.xml"
     Public G_FicGet(100) As String
     Public G_indice As Int16 = 0
     Public G_max As Int16 = 0
@@ -31,7 +31,13 @@ Module Module1
     Public PRM_HISTO As String
     Private Const SLEEPTIME As Integer = 1000 ' Milliseconds = 1 second
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
+    Private Sub Sleep(ByVal dwMilliseconds As Integer)
+        System.Threading.Thread.Sleep(dwMilliseconds)
+    End Sub
+
+    Public Sub Main()
+        If InitCybinfo() Then Application.Run(Travail)
+    End Sub
 
 
 
@@ -313,18 +319,18 @@ Fin_InitCybinfo:
 
         brush = New SolidBrush(Colorfond)
         brushBlack = New SolidBrush(Colortext)
-        ' The banner is filled with brushBlack and the text is drawn with brush (white), giving
-        ' white text on black.
-        G1.FillRectangle(brushBlack, 1, 1, Y, X)
-        G1.DrawString(txt1, font, brush, text1Point)
-        G1.DrawString(txt2, font, brush, text2Point)
+        ' The banner is filled with brush (white) and the text is drawn with brushBlack, giving
+        ' black text on white.
+        G1.FillRectangle(brush, 1, 1, Y, X)
+        G1.DrawString(txt1, font, brushBlack, text1Point)
+        G1.DrawString(txt2, font, brushBlack, text2Point)
         ' The JPEG is saved with the ".TALBETIA" extension because Gene_PDF rebuilds the path as
         ' dossier\name & extension. The extension passed next must match it.
-        bmp.Save(PRM_PATH_W & "\" & nameFichier & ".TALBETIA", System.Drawing.Imaging.ImageFormat.Jpeg)
+        bmp.Save(PRM_PATH_W & IO.Path.DirectorySeparatorChar & nameFichier & ".TALBETIA", System.Drawing.Imaging.ImageFormat.Jpeg)
         Gene_PDF(nameFichier, PRM_PATH_W, ".TALBETIA", "IAR_")
         ' Success is decided by the PDF in PRM_PATH_W with the IAR_ prefix, not by Gene_PDF's
         ' return value.
-        If System.IO.File.Exists(PRM_PATH_W & "\IAR_" & nameFichier & ".pdf") Then
+        If System.IO.File.Exists(PRM_PATH_W & IO.Path.DirectorySeparatorChar & "IAR_" & nameFichier & ".pdf") Then
             resultfichier = "OK"
         Else
             resultfichier = "Impossible de creer l'AR (PDF)"
@@ -362,7 +368,7 @@ Fin_InitCybinfo:
             .cOption("JPEGColorscount") = 0
             .cOption("JPEGQuality") = 90
             .cOption("Logging") = 0
-            .cOption("AutosaveDirectory") = PRM_PATH_W & "\"    ' ex: "c:\temp\pdf\"
+            .cOption("AutosaveDirectory") = PRM_PATH_W & IO.Path.DirectorySeparatorChar    ' ex: "c:\temp\pdf\"
             ' This name must match the one tested after printing, or a PDF that was produced is
             ' reported as missing.
             .cOption("AutosaveFilename") = prefixe & nameFichier & ".pdf"
@@ -371,7 +377,7 @@ Fin_InitCybinfo:
             'On definit l'imprimante pdfcreator par defaut
             .cDefaultPrinter = PRM_IMP_PDF 'pdfcreator
 
-            .cPrintFile(dossier & "\" & nameFichier & extension)
+            .cPrintFile(dossier & IO.Path.DirectorySeparatorChar & nameFichier & extension)
             .cPrinterStop = False
             ' The 2-second pause lets PDFCreator take the job before the printer is stopped and
             ' the defaults restored.
@@ -389,7 +395,7 @@ GenerePDF:
         TST_PDF = 3
         ' "OK" is returned only when the PDF exists in PRM_PATH_W, whatever the dossier argument
         ' was.
-        If File.Exists(PRM_PATH_W & "\" & prefixe & nameFichier & ".pdf") = True Then
+        If File.Exists(PRM_PATH_W & IO.Path.DirectorySeparatorChar & prefixe & nameFichier & ".pdf") = True Then
             TST_PDF = 0 : Gene_PDF = "OK" : Exit Function
         ElseIf TST_PDF < 2 Then
             TST_PDF = TST_PDF + 1 : GoTo GenerePDF
@@ -397,7 +403,7 @@ GenerePDF:
 
 
         TST_PDF = 0
-        If File.Exists(PRM_PATH_W & "\" & prefixe & nameFichier & ".pdf") = True Then
+        If File.Exists(PRM_PATH_W & IO.Path.DirectorySeparatorChar & prefixe & nameFichier & ".pdf") = True Then
             Gene_PDF = "OK" : Exit Function
         Else
             Gene_PDF = "Impossible de generer PDF" : Exit Function

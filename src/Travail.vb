@@ -120,10 +120,10 @@ Public Class Travail
         Dim wTamponne As Object
 
         'gestion des différents cas possibles.
-        wOri = PRM_PATH_O & "\" & ListView1.Items.Item(G_indice).Text & ".doc"
-        wTampon = PRM_PATH_T & "\" & ListView1.Items.Item(G_indice).Text & ".doc"
+        wOri = PRM_PATH_O & IO.Path.DirectorySeparatorChar & ListView1.Items.Item(G_indice).Text & ".doc"
+        wTampon = PRM_PATH_T & IO.Path.DirectorySeparatorChar & ListView1.Items.Item(G_indice).Text & ".doc"
         ' fichier sous cette forme de .doc au tampon
-        wTamponne = PRM_PATH_T & "\" & ListView1.Items.Item(G_indice).Text & ".pdf"
+        wTamponne = PRM_PATH_T & IO.Path.DirectorySeparatorChar & ListView1.Items.Item(G_indice).Text & ".pdf"
         ' fichier déjà sous cette forme en retour
         Dim tampon As String
         Dim retour
@@ -146,18 +146,18 @@ Public Class Travail
 
             If System.IO.File.Exists(wTamponne) Then
                 'or le transfert ne se fait que si OK.
-                System.IO.File.Copy(wTamponne, PRM_PATH_W & "\" & "PDF_" & ListView1.Items.Item(G_indice).Text & ".pdf", True)
+                System.IO.File.Copy(wTamponne, PRM_PATH_W & IO.Path.DirectorySeparatorChar & "PDF_" & ListView1.Items.Item(G_indice).Text & ".pdf", True)
             End If
 
         End If
 
         'fusion des fichiers 
-        If System.IO.File.Exists(PRM_PATH_W & "\" & "PDF_" & ListView1.Items.Item(G_indice).Text & ".pdf ") And System.IO.File.Exists(PRM_PATH_W & "\" & "IAR_" & ListView1.Items.Item(G_indice).Text & ".pdf ") Then
+        If System.IO.File.Exists(PRM_PATH_W & IO.Path.DirectorySeparatorChar & "PDF_" & ListView1.Items.Item(G_indice).Text & ".pdf") And System.IO.File.Exists(PRM_PATH_W & IO.Path.DirectorySeparatorChar & "IAR_" & ListView1.Items.Item(G_indice).Text & ".pdf") Then
             ' Removes the old output so the check below only sees a file made by this run.
-            DeleteFichier(PRM_PATH_T & "\" & ListView1.Items.Item(G_indice).Text & ".pdf")
+            DeleteFichier(PRM_PATH_T & IO.Path.DirectorySeparatorChar & ListView1.Items.Item(G_indice).Text & ".pdf")
 
             ' IAR_ goes under each page of PDF_. The quotes keep paths with spaces intact.
-            Commande = "pdftk """ & PRM_PATH_W & "\" & "PDF_" & ListView1.Items.Item(G_indice).Text & ".pdf"" background """ & PRM_PATH_W & "\" & "IAR_" & ListView1.Items.Item(G_indice).Text & ".pdf"" output """ & PRM_PATH_T & "\" & ListView1.Items.Item(G_indice).Text & ".pdf"" "
+            Commande = "pdftk """ & PRM_PATH_W & IO.Path.DirectorySeparatorChar & "PDF_" & ListView1.Items.Item(G_indice).Text & ".pdf"" background """ & PRM_PATH_W & IO.Path.DirectorySeparatorChar & "IAR_" & ListView1.Items.Item(G_indice).Text & ".pdf"" output """ & PRM_PATH_T & IO.Path.DirectorySeparatorChar & ListView1.Items.Item(G_indice).Text & ".pdf"" "
 
             ' The existence check below relies on pdftk having finished when this returns.
             ShellAndWaitNoRef(Commande, 0, True)
@@ -166,7 +166,7 @@ Public Class Travail
 
 
         'affichage du résultat du tampon
-        If System.IO.File.Exists(PRM_PATH_T & "\" & ListView1.Items.Item(G_indice).Text & ".pdf") Then
+        If System.IO.File.Exists(PRM_PATH_T & IO.Path.DirectorySeparatorChar & ListView1.Items.Item(G_indice).Text & ".pdf") Then
 
             ListView1.Items.Item(G_indice).SubItems(4).Text = "tampon réussi"
             ListView1.Items.Item(G_indice).ForeColor = Color.Green
