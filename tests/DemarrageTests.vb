@@ -29,8 +29,10 @@ Public Class DemarrageTests
 
     <Fact>
     Public Sub LePremierDemarrageOuvreLaConfigurationEtEnregistreSesValeurs()
+        Dim proposee As String = Nothing
         Dim saisie As New Dialogue(Sub(fenetre)
                                        Dim dialogue = DirectCast(fenetre, Configuration)
+                                       proposee = dialogue.TextBoxImpPDF.Text
                                        dialogue.TextBoxOrigine.Text = Origine
                                        dialogue.TextBoxResultat.Text = Resultat
                                        dialogue.TextBoxImpPDF.Text = "PDFCreator"
@@ -39,6 +41,7 @@ Public Class DemarrageTests
                                    End Sub)
 
         Assert.True(InitCybinfo())
+        Assert.Equal("PDFCreator", proposee)
         Assert.Equal({Origine, Resultat, "PDFCreator", "CLE"}, {PRM_PATH_O, PRM_PATH_T, PRM_IMP_PDF, PRM_KEY})
 
         Global.TALBETIA.ACTES.My.MyProject.Forms.Configuration.Dispose()
