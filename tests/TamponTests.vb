@@ -54,7 +54,6 @@ Public Class TamponTests
         Travail.Show()
         Assert.Equal(0, Travail.ListView1.Items.Count)
         Assert.False(Travail.Timer1.Enabled)
-        Travail.Close()
     End Sub
 
     <Fact>
@@ -85,6 +84,5 @@ Public Class TamponTests
             Assert.Contains("/DCTDecode", tamponne)
             Assert.Contains(acte & ".doc", tamponne)
         Next
-        Travail.Close()
     End Sub
 End Class
