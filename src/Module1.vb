@@ -324,9 +324,11 @@ Fin_InitCybinfo:
         G1.FillRectangle(brush, 1, 1, Y, X)
         G1.DrawString(txt1, font, brushBlack, text1Point)
         G1.DrawString(txt2, font, brushBlack, text2Point)
+        G1.Dispose() : font.Dispose() : brush.Dispose() : brushBlack.Dispose()
         ' The JPEG is saved with the ".TALBETIA" extension because Gene_PDF rebuilds the path as
         ' dossier\name & extension. The extension passed next must match it.
         bmp.Save(PRM_PATH_W & IO.Path.DirectorySeparatorChar & nameFichier & ".TALBETIA", System.Drawing.Imaging.ImageFormat.Jpeg)
+        bmp.Dispose()
         Gene_PDF(nameFichier, PRM_PATH_W, ".TALBETIA", "IAR_")
         ' Success is decided by the PDF in PRM_PATH_W with the IAR_ prefix, not by Gene_PDF's
         ' return value.
@@ -390,15 +392,15 @@ Fin_InitCybinfo:
 
         End With
 
+        TST_PDF = 0
 GenerePDF:
 
-        TST_PDF = 3
         ' "OK" is returned only when the PDF exists in PRM_PATH_W, whatever the dossier argument
         ' was.
         If File.Exists(PRM_PATH_W & IO.Path.DirectorySeparatorChar & prefixe & nameFichier & ".pdf") = True Then
             TST_PDF = 0 : Gene_PDF = "OK" : Exit Function
         ElseIf TST_PDF < 2 Then
-            TST_PDF = TST_PDF + 1 : GoTo GenerePDF
+            TST_PDF = TST_PDF + 1 : Sleep(2000) : GoTo GenerePDF
         End If
 
 
@@ -431,9 +433,12 @@ GenerePDF:
 
         If File.Exists(namefichier) = True Then
             ' The loop makes at most five delete attempts, 200 ms apart. Setting I1 to 10 ends it
-            ' as soon as the file is gone.
+            ' as soon as the file is gone. Only the last attempt's failure is raised.
             While (I1 < 5)
-                Kill(namefichier)
+                Try
+                    Kill(namefichier)
+                Catch ex As Exception When I1 < 4
+                End Try
                 Sleep(200)
                 If File.Exists(namefichier) = True Then
                     GoTo Suiv

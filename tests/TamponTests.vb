@@ -63,15 +63,25 @@ Public Class TamponTests
         File.WriteAllText(Path.Combine(Racine, "A4.doc"), "acte A4")
         Gene_PDF("A4", Racine, ".doc", "PDF_")
         File.Move(Path.Combine(PRM_PATH_W, "PDF_A4.pdf"), Path.Combine(Resultat, "A4.pdf"))
+        ' Another process still holds RESULTAT/A4.pdf (made undeletable) until shortly after its turn comes.
+        Process.Start("chattr", "+i " & Path.Combine(Resultat, "A4.pdf")).WaitForExit()
+        Dim limite As Date = Now.AddMinutes(1)
+        Dim liberation = Threading.Tasks.Task.Run(Sub()
+                                                      While Not File.Exists(Path.Combine(PRM_PATH_W, "PDF_A4.pdf")) AndAlso Now < limite
+                                                          Threading.Thread.Sleep(10)
+                                                      End While
+                                                      Threading.Thread.Sleep(100)
+                                                      Process.Start("chattr", "-i " & Path.Combine(Resultat, "A4.pdf")).WaitForExit()
+                                                  End Sub)
 
         Dim Travail = OuvrirListe("A1;Budget;3;4;5;6;7;8;9;10;11;12;AR-1;12/03/2026", "A2;Absent;3;4;5;6;7;8;9;10;11;12;AR-2;13/03/2026",
                                   "A/3;Invalide;3;4;5;6;7;8;9;10;11;12;AR-3;14/03/2026", "A4;Déjà PDF;3;4;5;6;7;8;9;10;11;12;AR-4;15/03/2026")
         Dim fin As New Dialogue(Sub(fenetre) fenetre.Close())
-        Dim limite As Date = Now.AddMinutes(1)
         While fin.Titre Is Nothing AndAlso Now < limite
             Application.DoEvents()
             Threading.Thread.Sleep(20)
         End While
+        liberation.Wait()
 
         Assert.Equal("Traitement terminé", fin.Titre)
         Dim etats = Travail.ListView1.Items.Cast(Of ListViewItem).Select(Function(acte) acte.SubItems(4).Text)
