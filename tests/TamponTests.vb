@@ -62,16 +62,18 @@ Public Class TamponTests
         ' An unstamped PDF already in RESULTAT, printed as the program prints an act.
         File.WriteAllText(Path.Combine(Racine, "A4.doc"), "acte A4")
         Gene_PDF("A4", Racine, ".doc", "PDF_")
-        File.Move(Path.Combine(PRM_PATH_W, "PDF_A4.pdf"), Path.Combine(Resultat, "A4.pdf"))
+        Dim imprime As String = Path.Combine(PRM_PATH_W, "PDF_A4.pdf")
+        Dim retenu As String = Path.Combine(Resultat, "A4.pdf")
+        File.Move(imprime, retenu)
         ' Another process still holds RESULTAT/A4.pdf (made undeletable) until shortly after its turn comes.
-        Process.Start("chattr", "+i " & Path.Combine(Resultat, "A4.pdf")).WaitForExit()
+        Process.Start("chattr", "+i " & retenu).WaitForExit()
         Dim limite As Date = Now.AddMinutes(1)
         Dim liberation = Threading.Tasks.Task.Run(Sub()
-                                                      While Not File.Exists(Path.Combine(PRM_PATH_W, "PDF_A4.pdf")) AndAlso Now < limite
+                                                      While Not File.Exists(imprime) AndAlso Now < limite
                                                           Threading.Thread.Sleep(10)
                                                       End While
                                                       Threading.Thread.Sleep(100)
-                                                      Process.Start("chattr", "-i " & Path.Combine(Resultat, "A4.pdf")).WaitForExit()
+                                                      Process.Start("chattr", "-i " & retenu).WaitForExit()
                                                   End Sub)
 
         Dim Travail = OuvrirListe("A1;Budget;3;4;5;6;7;8;9;10;11;12;AR-1;12/03/2026", "A2;Absent;3;4;5;6;7;8;9;10;11;12;AR-2;13/03/2026",
