@@ -280,8 +280,6 @@ Fin_InitCybinfo:
         Dim Colortext As Color
         Dim fontStyle As String
         Dim fontSize As Int32
-        Dim X As Int32
-        Dim Y As Int32
         Dim width As Int32
         Dim height As Int32
         Dim bmp As Bitmap
@@ -305,11 +303,11 @@ Fin_InitCybinfo:
 
         fontStyle = "Arial"
         fontSize = 10
-        X = 45
-        Y = 400
-        ' Bitmap takes width then height, so the banner is 400 px wide and 45 px high. Text at y=5
-        ' and y=25 in 10 pt Arial fits inside it.
-        bmp = New Bitmap(Y, X)
+        height = 45
+        width = 400
+        ' The banner is 400 px wide and 45 px high. Text at y=5 and y=25 in 10 pt Arial fits
+        ' inside it.
+        bmp = New Bitmap(width, height)
 
         G1 = Graphics.FromImage(bmp)
         font = New Font(fontStyle, fontSize)
@@ -321,7 +319,7 @@ Fin_InitCybinfo:
         brushBlack = New SolidBrush(Colortext)
         ' The banner is filled with brush (white) and the text is drawn with brushBlack, giving
         ' black text on white.
-        G1.FillRectangle(brush, 1, 1, Y, X)
+        G1.FillRectangle(brush, 1, 1, width, height)
         G1.DrawString(txt1, font, brushBlack, text1Point)
         G1.DrawString(txt2, font, brushBlack, text2Point)
         G1.Dispose() : font.Dispose() : brush.Dispose() : brushBlack.Dispose()
