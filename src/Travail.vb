@@ -80,7 +80,7 @@ Public Class Travail
             G_max = Indice
             G_indice = 0
 
-            Timer1.Enabled = "true"
+            Timer1.Enabled = True
 
         End If
 
@@ -96,7 +96,7 @@ Public Class Travail
 
         ' Stopped first so a tick never runs again while this act is being processed. Every path
         ' but the final one turns it back on.
-        Timer1.Enabled = "false"
+        Timer1.Enabled = False
 
         If G_indice = G_max Then
             MsgBox("Génération des tampons terminée", 64, "Traitement terminé")
@@ -110,7 +110,7 @@ Public Class Travail
             ListView1.Items.Item(G_indice).SubItems(4).Text = "tampon impossible"
             ListView1.Items.Item(G_indice).ForeColor = Color.Red
             G_indice = G_indice + 1
-            Timer1.Enabled = "true"
+            Timer1.Enabled = True
             Exit Sub
         End If
 
@@ -178,7 +178,7 @@ Public Class Travail
         End If
 
         G_indice = G_indice + 1
-        Timer1.Enabled = "true"
+        Timer1.Enabled = True
     End Sub
 
     Private Function NomFichierValide(ByVal nom As String) As Boolean
