@@ -236,19 +236,19 @@ LireXml:
         PRM_PATH_T = objXMLNodes.Current.SelectSingleNode("RESULTAT").Value
         ' Checks run in order, and only the first failure is shown before returning False.
         If PRM_IMP_PDF = "" Then
-            MsgBox("Erreur : Veuillez indiquer l'imprimante PDFCreator ", 16, "Anomalie")
+            MsgBox("Erreur : Veuillez indiquer l'imprimante PDFCreator ", vbCritical, "Anomalie")
             Res = False : GoTo Fin_InitCybinfo
         ElseIf PRM_PATH_O = "" Then
-            MsgBox("Erreur : Veuillez indiquer Le dossier des actes d'origines ", 16, "Anomalie")
+            MsgBox("Erreur : Veuillez indiquer Le dossier des actes d'origines ", vbCritical, "Anomalie")
             Res = False : GoTo Fin_InitCybinfo
         ElseIf PRM_PATH_T = "" Then
-            MsgBox("Erreur : Veuillez indiquer Le dossier des actes tamponnés", 16, "Anomalie")
+            MsgBox("Erreur : Veuillez indiquer Le dossier des actes tamponnés", vbCritical, "Anomalie")
             Res = False : GoTo Fin_InitCybinfo
         ElseIf Dir(PRM_PATH_O, vbDirectory) = "" Then
-            MsgBox("Erreur : Le dossier des actes d'origines " & PRM_PATH_O & " n'existe pas ! Merci de le créér ou de mettre à jour votre configuration", 16, "Anomalie")
+            MsgBox("Erreur : Le dossier des actes d'origines " & PRM_PATH_O & " n'existe pas ! Merci de le créér ou de mettre à jour votre configuration", vbCritical, "Anomalie")
             Res = False : GoTo Fin_InitCybinfo
         ElseIf Dir(PRM_PATH_T, vbDirectory) = "" Then
-            MsgBox("Erreur : Le dossier des actes tamponnés " & PRM_PATH_T & " n'existe pas ! Merci de le créér ou de mettre à jour votre configuration", 16, "Anomalie")
+            MsgBox("Erreur : Le dossier des actes tamponnés " & PRM_PATH_T & " n'existe pas ! Merci de le créér ou de mettre à jour votre configuration", vbCritical, "Anomalie")
             Res = False : GoTo Fin_InitCybinfo
         Else
             Res = True

@@ -99,7 +99,7 @@ Public Class Travail
         Timer1.Enabled = False
 
         If G_indice = G_max Then
-            MsgBox("Génération des tampons terminée", 64, "Traitement terminé")
+            MsgBox("Génération des tampons terminée", vbInformation, "Traitement terminé")
             Exit Sub
         End If
         ListView1.Items.Item(G_indice).ForeColor = Color.Gray
